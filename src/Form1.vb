@@ -144,6 +144,7 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         line.Text = "通用"
         type.Text = "A"
+        If Environ("GDDNS_API") <> "" Then WebClient1.BaseAddress = Environ("GDDNS_API")
 
         ' Style 0 hides the window. The first call waits for the program to exit, so it has
         ' finished before the second call starts it again without waiting.
