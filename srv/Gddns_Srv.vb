@@ -6,7 +6,6 @@ Module Gddns_Srv
     ReadOnly marksfile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Gddns_Srv.marks")
     ReadOnly marks As New Dictionary(Of String, String())
     Const Interval As Integer = 5 * 60 * 1000
-    Dim timer As Threading.Timer
 
     Sub Main(ByVal args() As String)
         If args.Length = 0 Then Exit Sub
@@ -40,7 +39,8 @@ Module Gddns_Srv
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 5553)
         listener.Server.SetSocketOption(Net.Sockets.SocketOptionLevel.Socket, Net.Sockets.SocketOptionName.ReuseAddress, True)
         listener.Start()
-        timer = New Threading.Timer(AddressOf DdnsAll, Nothing, 0, Interval)
+        Dim updater As New Threading.Thread(AddressOf DdnsAll) With {.IsBackground = True}
+        updater.Start()
         Do
             Using sock As Net.Sockets.Socket = listener.AcceptSocket()
                 Dim buf(1023) As Byte
@@ -75,14 +75,17 @@ Module Gddns_Srv
         IO.File.WriteAllLines(marksfile, lines)
     End Sub
 
-    Private Sub DdnsAll(ByVal state As Object)
-        Dim all As List(Of String())
-        SyncLock marks
-            all = New List(Of String())(marks.Values)
-        End SyncLock
-        For Each m As String() In all
-            Ddns(m)
-        Next
+    Private Sub DdnsAll()
+        Do
+            Dim all As List(Of String())
+            SyncLock marks
+                all = New List(Of String())(marks.Values)
+            End SyncLock
+            For Each m As String() In all
+                Ddns(m)
+            Next
+            Threading.Thread.Sleep(Interval)
+        Loop
     End Sub
 
     ' Points the record at the address the API sees this request come from. The API address is
