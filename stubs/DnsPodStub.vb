@@ -44,60 +44,58 @@ Module DnsPodStub
 
     Private Function Answer(ByVal method As String, ByVal f As Dictionary(Of String, String), ByVal remote As String) As String
         If Field(f, "login_email") <> email OrElse Field(f, "login_password") <> password Then Return Status(-1)
-        SyncLock domains
-            If method = "Domain.List" Then
-                Dim ret As String = Status(1) & "<domains>" & vbLf
-                For Each d As Domain In domains
-                    ret &= "<domain>" & vbLf & "<id>" & d.Id & "</id>" & vbLf & "<name>" & d.Name & "</name>" & vbLf & "<grade>D_Free</grade>" & vbLf &
-                        "<status>enable</status>" & vbLf & "<records>" & d.Records.Count & "</records>" & vbLf & "</domain>" & vbLf
-                Next
-                Return ret & "</domains>" & vbLf
-            ElseIf method = "Domain.Create" Then
-                If Field(f, "domain") = "" Then Return Status(2)
-                lastid += 1
-                domains.Add(New Domain With {.Id = lastid, .Name = f("domain")})
-                Return Status(1)
-            End If
-
-            Dim dom As Domain = domains.Find(Function(d) d.Id = Field(f, "domain_id"))
-            If dom Is Nothing Then Return Status(2)
-            Dim rec As Dictionary(Of String, String) = dom.Records.Find(Function(r) r("id") = Field(f, "record_id"))
-            Select Case method
-                Case "Domain.Remove"
-                    domains.Remove(dom)
-                Case "Record.List"
-                    Dim ret As String = Status(1) & "<records>" & vbLf
-                    For Each r As Dictionary(Of String, String) In dom.Records
-                        ret &= "<record>" & vbLf
-                        For Each name As String In {"id", "name", "line", "type", "ttl", "value", "mx", "enabled"}
-                            ret &= "<" & name & ">" & r(name) & "</" & name & ">" & vbLf
-                        Next
-                        ret &= "</record>" & vbLf
-                    Next
-                    Return ret & "</records>" & vbLf
-                Case "Record.Create", "Record.Modify"
-                    If method = "Record.Modify" AndAlso rec Is Nothing OrElse Field(f, "value") = "" Then Return Status(2)
-                    If method = "Record.Create" Then
-                        lastid += 1
-                        rec = New Dictionary(Of String, String) From {{"id", lastid}, {"enabled", "1"}}
-                        dom.Records.Add(rec)
-                    End If
-                    rec("name") = Field(f, "sub_domain")
-                    rec("type") = Field(f, "record_type")
-                    rec("line") = Field(f, "record_line")
-                    rec("value") = f("value")
-                    rec("mx") = Field(f, "mx")
-                    rec("ttl") = Field(f, "ttl")
-                Case "Record.Remove"
-                    If Not dom.Records.Remove(rec) Then Return Status(2)
-                Case "Record.Ddns"
-                    If rec Is Nothing Then Return Status(2)
-                    rec("name") = Field(f, "sub_domain")
-                    rec("value") = remote
-                Case Else
-                    Return Status(2)
-            End Select
+        If method = "Domain.List" Then
+            Dim ret As String = Status(1) & "<domains>" & vbLf
+            For Each d As Domain In domains
+                ret &= "<domain>" & vbLf & "<id>" & d.Id & "</id>" & vbLf & "<name>" & d.Name & "</name>" & vbLf & "<grade>D_Free</grade>" & vbLf &
+                    "<status>enable</status>" & vbLf & "<records>" & d.Records.Count & "</records>" & vbLf & "</domain>" & vbLf
+            Next
+            Return ret & "</domains>" & vbLf
+        ElseIf method = "Domain.Create" Then
+            If Field(f, "domain") = "" Then Return Status(2)
+            lastid += 1
+            domains.Add(New Domain With {.Id = lastid, .Name = f("domain")})
             Return Status(1)
-        End SyncLock
+        End If
+
+        Dim dom As Domain = domains.Find(Function(d) d.Id = Field(f, "domain_id"))
+        If dom Is Nothing Then Return Status(2)
+        Dim rec As Dictionary(Of String, String) = dom.Records.Find(Function(r) r("id") = Field(f, "record_id"))
+        Select Case method
+            Case "Domain.Remove"
+                domains.Remove(dom)
+            Case "Record.List"
+                Dim ret As String = Status(1) & "<records>" & vbLf
+                For Each r As Dictionary(Of String, String) In dom.Records
+                    ret &= "<record>" & vbLf
+                    For Each name As String In {"id", "name", "line", "type", "ttl", "value", "mx", "enabled"}
+                        ret &= "<" & name & ">" & r(name) & "</" & name & ">" & vbLf
+                    Next
+                    ret &= "</record>" & vbLf
+                Next
+                Return ret & "</records>" & vbLf
+            Case "Record.Create", "Record.Modify"
+                If method = "Record.Modify" AndAlso rec Is Nothing OrElse Field(f, "value") = "" Then Return Status(2)
+                If method = "Record.Create" Then
+                    lastid += 1
+                    rec = New Dictionary(Of String, String) From {{"id", lastid}, {"enabled", "1"}}
+                    dom.Records.Add(rec)
+                End If
+                rec("name") = Field(f, "sub_domain")
+                rec("type") = Field(f, "record_type")
+                rec("line") = Field(f, "record_line")
+                rec("value") = f("value")
+                rec("mx") = Field(f, "mx")
+                rec("ttl") = Field(f, "ttl")
+            Case "Record.Remove"
+                If Not dom.Records.Remove(rec) Then Return Status(2)
+            Case "Record.Ddns"
+                If rec Is Nothing Then Return Status(2)
+                rec("name") = Field(f, "sub_domain")
+                rec("value") = remote
+            Case Else
+                Return Status(2)
+        End Select
+        Return Status(1)
     End Function
 End Module
