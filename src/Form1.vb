@@ -20,7 +20,7 @@ Public Class Form1
     Private Sub GetDomain()
         domain.Items.Clear()
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml"
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml"
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ' The relative method name is resolved against WebClient1.BaseAddress, set in the
         ' designer.
@@ -45,8 +45,10 @@ Public Class Form1
 
     Private Sub GetSubDomain()
         subdomain.Items.Clear()
+        subdomainid = 0
+        GroupBox4.Text = "添加记录"
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml" & "&domain_id=" & domainid.ToString
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Record.List", postdata)
         Dim m As System.Text.RegularExpressions.Match
@@ -154,7 +156,8 @@ Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' A subdomainid of 0 means add, otherwise modify. It is reset to 0 when the selection is
-        ' cleared, and it is Nothing before any selection, which also compares equal to 0 here.
+        ' cleared or the record list is reloaded, and it is Nothing before any selection, which
+        ' also compares equal to 0 here.
         If subdomainid = 0 Then
             tianjiajilu()
         Else
@@ -164,7 +167,7 @@ Public Class Form1
 
     Private Sub tianjiajilu()
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml" & "&domain_id=" & domainid.ToString & "&sub_domain=" & hostname.Text & "&record_type=" & type.Text & "&record_line=" & line2(line.Text) & "&value=" & value.Text & "&mx=" & mx.Text & "&ttl=" & ttl.Text
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&sub_domain=" & Net.WebUtility.UrlEncode(hostname.Text) & "&record_type=" & Net.WebUtility.UrlEncode(type.Text) & "&record_line=" & Net.WebUtility.UrlEncode(line2(line.Text)) & "&value=" & Net.WebUtility.UrlEncode(value.Text) & "&mx=" & Net.WebUtility.UrlEncode(mx.Text) & "&ttl=" & Net.WebUtility.UrlEncode(ttl.Text)
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Record.Create", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
@@ -177,7 +180,7 @@ Public Class Form1
 
     Private Sub xiugaijilu()
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml" & "&domain_id=" & domainid.ToString & "&record_id=" & subdomainid.ToString & "&sub_domain=" & hostname.Text & "&record_type=" & type.Text & "&record_line=" & line2(line.Text) & "&value=" & value.Text & "&mx=" & mx.Text & "&ttl=" & ttl.Text
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&record_id=" & subdomainid.ToString & "&sub_domain=" & Net.WebUtility.UrlEncode(hostname.Text) & "&record_type=" & Net.WebUtility.UrlEncode(type.Text) & "&record_line=" & Net.WebUtility.UrlEncode(line2(line.Text)) & "&value=" & Net.WebUtility.UrlEncode(value.Text) & "&mx=" & Net.WebUtility.UrlEncode(mx.Text) & "&ttl=" & Net.WebUtility.UrlEncode(ttl.Text)
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Record.Modify", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
@@ -216,7 +219,7 @@ Public Class Form1
         ' Cancel also returns an empty string, so it ends here without a request.
         If domainname = "" Then Exit Sub
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml" & "&domain=" & domainname
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain=" & Net.WebUtility.UrlEncode(domainname)
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Domain.Create", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
@@ -229,7 +232,7 @@ Public Class Form1
 
     Private Sub shanchuyuming_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles shanchuyuming.Click
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml" & "&domain_id=" & domainid.ToString
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Domain.Remove", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
@@ -254,7 +257,7 @@ Public Class Form1
 
     Private Sub shanchujilu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles shanchujilu.Click
         Dim postdata, ret As String
-        postdata = "login_email=" & uid.Text & "&login_password=" & pwd.Text & "&format=xml" & "&domain_id=" & domainid.ToString & "&record_id=" & subdomainid.ToString
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&record_id=" & subdomainid.ToString
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Record.Remove", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
@@ -290,12 +293,16 @@ Public Class Form1
         Dim ep As New Net.IPEndPoint(Net.IPAddress.Parse("127.0.0.1"), 5553)
 
         Dim recv(1) As Byte
-        sock.Connect(ep)
-        sock.Send(System.Text.Encoding.ASCII.GetBytes("is|" + domainid.ToString + "|" + rid))
-        sock.Receive(recv)
-        sock.Close()
+        Try
+            sock.Connect(ep)
+            sock.Send(System.Text.Encoding.ASCII.GetBytes("is|" + domainid.ToString + "|" + rid))
+            sock.Receive(recv)
+        Catch ex As Net.Sockets.SocketException
+        Finally
+            sock.Close()
+        End Try
         ' Only the first byte of the reply is read, and "2" means the record is marked dynamic.
-        ' Any other byte, or no reply, gives False.
+        ' Any other byte, no reply or no service gives False.
         If recv(0) = Asc("2") Then
             Return True
         Else

@@ -96,7 +96,7 @@ Module Gddns_Srv
             Using wc As New Net.WebClient
                 wc.BaseAddress = If(Environment.GetEnvironmentVariable("GDDNS_API"), "https://www.dnspod.com/API/")
                 wc.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
-                wc.UploadString("Record.Ddns", "login_email=" & m(0) & "&login_password=" & m(1) & "&format=xml" & "&domain_id=" & m(2) & "&record_id=" & m(3) & "&sub_domain=" & m(4))
+                wc.UploadString("Record.Ddns", "login_email=" & Net.WebUtility.UrlEncode(m(0)) & "&login_password=" & Net.WebUtility.UrlEncode(m(1)) & "&format=xml" & "&domain_id=" & m(2) & "&record_id=" & m(3) & "&sub_domain=" & Net.WebUtility.UrlEncode(m(4)))
             End Using
         Catch ex As Net.WebException
         End Try

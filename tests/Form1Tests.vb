@@ -4,6 +4,9 @@ Public Class Form1Tests
     Implements IDisposable
 
     Const Api As String = "http://127.0.0.1:18053/API/"
+    ' Fields with characters that a form body must encode.
+    Const Email As String = "me+dns@abc.com"
+    Const Password As String = "s&c=r%t+1"
     ReadOnly stub As Process
     ReadOnly form As New Form1
 
@@ -11,12 +14,12 @@ Public Class Form1Tests
         Srv("-u")
         IO.File.Delete("Gddns_Srv.marks")
         Environment.SetEnvironmentVariable("GDDNS_API", Api)
-        stub = Process.Start(New ProcessStartInfo("mono", "DnsPodStub.exe 18053 me@abc.com secret") With {.UseShellExecute = False})
+        stub = Process.Start(New ProcessStartInfo("mono", "DnsPodStub.exe 18053 " & Email & " " & Password) With {.UseShellExecute = False})
         WaitFor(Function() Post("Domain.List") <> "")
         form.Show()
         WaitFor(Function() Service("is|0|0") <> "")
-        form.uid.Text = "me@abc.com"
-        form.pwd.Text = "secret"
+        form.uid.Text = Email
+        form.pwd.Text = Password
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -33,7 +36,7 @@ Public Class Form1Tests
     Private Function Post(ByVal method As String, Optional ByVal fields As String = "") As String
         Try
             Using wc As New Net.WebClient
-                Return wc.UploadString(Api & method, "login_email=me@abc.com&login_password=secret&format=xml" & fields)
+                Return wc.UploadString(Api & method, "login_email=" & Uri.EscapeDataString(Email) & "&login_password=" & Uri.EscapeDataString(Password) & "&format=xml" & fields)
             End Using
         Catch ex As Net.WebException
             Return ""
@@ -117,7 +120,7 @@ Public Class Form1Tests
     Public Sub LoginListsTheDomains()
         Post("Domain.Create", "&domain=abc.com")
         Post("Domain.Create", "&domain=xyz.net")
-        form.login.PerformClick()
+        Assert.Empty(Dialogs(AddressOf form.login.PerformClick))
         Assert.Equal({"1,abc.com,正常", "2,xyz.net,正常"}, {Row(form.domain, 0), Row(form.domain, 1)})
     End Sub
 
@@ -161,12 +164,12 @@ Public Class Form1Tests
         OpenDomain()
         form.line.Text = "联通"
         form.hostname.Text = "mail"
-        form.value.Text = "5.6.7.8"
-        form.type.Text = "MX"
+        form.value.Text = "k=v+1&x%"
+        form.type.Text = "TXT"
         form.mx.Text = "10"
         form.ttl.Text = "300"
         Assert.Equal({"成功"}, Dialogs(AddressOf form.Button1.PerformClick))
-        Assert.Equal("2,联通,mail,5.6.7.8,MX,10,300,False", Row(form.subdomain, 0))
+        Assert.Equal("2,联通,mail,k=v+1&x%,TXT,10,300,False", Row(form.subdomain, 0))
         Assert.Contains("<line>cnc</line>", Post("Record.List", "&domain_id=1"))
     End Sub
 
@@ -206,6 +209,11 @@ Public Class Form1Tests
         Assert.Equal(0, form.subdomain.Items.Count)
         Assert.DoesNotContain("<record>", Post("Record.List", "&domain_id=1"))
         Assert.Equal("0", Service("is|1|2"))
+        ' With nothing selected, the button adds a record again.
+        form.hostname.Text = "new"
+        form.value.Text = "5.6.7.8"
+        Assert.Equal({"成功"}, Dialogs(AddressOf form.Button1.PerformClick))
+        Assert.StartsWith("3,", Row(form.subdomain, 0))
     End Sub
 
     <Fact>
@@ -224,7 +232,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub MarksOutliveTheServiceRestart()
-        Service("add|me@abc.com|secret|1|2|www")
+        Service("add|" & Email & "|" & Password & "|1|2|www")
         Srv("-u")
         Assert.Equal("", Service("is|1|2"))
         Process.Start(New ProcessStartInfo("mono", "Gddns_Srv.exe -i") With {.UseShellExecute = False})
