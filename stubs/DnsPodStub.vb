@@ -24,7 +24,7 @@ Module DnsPodStub
             Dim f As New Dictionary(Of String, String)
             For Each pair As String In New IO.StreamReader(ctx.Request.InputStream).ReadToEnd().Split("&"c)
                 Dim kv() As String = pair.Split(New Char() {"="c}, 2)
-                If kv.Length = 2 Then f(kv(0)) = Uri.UnescapeDataString(kv(1).Replace("+", " "))
+                If kv.Length = 2 Then f(kv(0)) = Net.WebUtility.UrlDecode(kv(1))
             Next
             Dim ret As String = Answer(ctx.Request.Url.Segments.Last(), f, ctx.Request.RemoteEndPoint.Address.ToString())
             Dim body() As Byte = Text.Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<dnspod>" & vbLf & ret & "</dnspod>" & vbLf)
