@@ -310,7 +310,7 @@ Public Class Form1
         End If
     End Function
 
-    Private Sub addddns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ddns.Click
+    Private Sub ddns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ddns.Click
         ' This toggles the state read from the last selected row. The list is then reloaded so the
         ' dynamic column shows the new state.
         If ddns_ Then
