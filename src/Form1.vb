@@ -65,10 +65,10 @@ Public Class Form1
                 ' subdomain_ItemSelectionChanged reads them back by these indices, so both places
                 ' must change together.
                 item = subdomain.Items.Add(m.Groups(1).Value)
-                ' line1 and line2 must stay exact inverses, because the label shown here is turned
-                ' back into the API code on create and modify. Values not in the table pass
+                ' linelabel and linecode must stay exact inverses, because the label shown here is
+                ' turned back into the API code on create and modify. Values not in the table pass
                 ' through unchanged both ways.
-                item.SubItems.Add(line1(m.Groups(3).Value))
+                item.SubItems.Add(linelabel(m.Groups(3).Value))
                 item.SubItems.Add(m.Groups(2).Value)
                 item.SubItems.Add(m.Groups(6).Value)
                 item.SubItems.Add(m.Groups(4).Value)
@@ -85,7 +85,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Function line1(ByVal v As String) As String
+    Private Function linelabel(ByVal v As String) As String
         Select Case v
             Case "default"
                 Return "通用"
@@ -100,7 +100,7 @@ Public Class Form1
         End Select
     End Function
 
-    Private Function line2(ByVal v As String) As String
+    Private Function linecode(ByVal v As String) As String
         Select Case v
             Case "通用"
                 Return "default"
@@ -167,7 +167,7 @@ Public Class Form1
 
     Private Sub tianjiajilu()
         Dim postdata, ret As String
-        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&sub_domain=" & Net.WebUtility.UrlEncode(hostname.Text) & "&record_type=" & Net.WebUtility.UrlEncode(type.Text) & "&record_line=" & Net.WebUtility.UrlEncode(line2(line.Text)) & "&value=" & Net.WebUtility.UrlEncode(value.Text) & "&mx=" & Net.WebUtility.UrlEncode(mx.Text) & "&ttl=" & Net.WebUtility.UrlEncode(ttl.Text)
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&sub_domain=" & Net.WebUtility.UrlEncode(hostname.Text) & "&record_type=" & Net.WebUtility.UrlEncode(type.Text) & "&record_line=" & Net.WebUtility.UrlEncode(linecode(line.Text)) & "&value=" & Net.WebUtility.UrlEncode(value.Text) & "&mx=" & Net.WebUtility.UrlEncode(mx.Text) & "&ttl=" & Net.WebUtility.UrlEncode(ttl.Text)
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Record.Create", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
@@ -180,7 +180,7 @@ Public Class Form1
 
     Private Sub xiugaijilu()
         Dim postdata, ret As String
-        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&record_id=" & subdomainid.ToString & "&sub_domain=" & Net.WebUtility.UrlEncode(hostname.Text) & "&record_type=" & Net.WebUtility.UrlEncode(type.Text) & "&record_line=" & Net.WebUtility.UrlEncode(line2(line.Text)) & "&value=" & Net.WebUtility.UrlEncode(value.Text) & "&mx=" & Net.WebUtility.UrlEncode(mx.Text) & "&ttl=" & Net.WebUtility.UrlEncode(ttl.Text)
+        postdata = "login_email=" & Net.WebUtility.UrlEncode(uid.Text) & "&login_password=" & Net.WebUtility.UrlEncode(pwd.Text) & "&format=xml" & "&domain_id=" & domainid.ToString & "&record_id=" & subdomainid.ToString & "&sub_domain=" & Net.WebUtility.UrlEncode(hostname.Text) & "&record_type=" & Net.WebUtility.UrlEncode(type.Text) & "&record_line=" & Net.WebUtility.UrlEncode(linecode(line.Text)) & "&value=" & Net.WebUtility.UrlEncode(value.Text) & "&mx=" & Net.WebUtility.UrlEncode(mx.Text) & "&ttl=" & Net.WebUtility.UrlEncode(ttl.Text)
         WebClient1.Headers.Add(Net.HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ret = WebClient1.UploadString("Record.Modify", postdata)
         If System.Text.RegularExpressions.Regex.Match(ret, "<code>\S*</code>").Value = "<code>1</code>" Then
