@@ -128,7 +128,7 @@ Public Class Form1
             ttl.Text = subdomain.Items(e.ItemIndex).SubItems(6).Text
             ' isddns returns a Boolean, which is stored as its text, "True" (4 characters) or
             ' "False" (5). So a length of 4 marks a record the local service keeps updated.
-            ddns_ = If(subdomain.Items(e.ItemIndex).SubItems(7).Text.Length = 4, True, False)
+            ddns_ = subdomain.Items(e.ItemIndex).SubItems(7).Text.Length = 4
         Else
             GroupBox4.Text = "添加记录"
             ' These defaults prepare the form for a new record, and Button1 will create rather
